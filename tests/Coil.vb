@@ -1,3 +1,7 @@
+' The library keeps its state in shared fields and numbered file channels, and DATIFIX reads
+' wgeom.dat from the current directory: the tests run one at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Test harness: builds the Aridata record that TreSTc builds from a valid CoilInputData, and
 ''' runs the calculation stages that TreSTc runs behind the licence check.
