@@ -698,23 +698,22 @@ Public Module publicPrezzi
         ' Minimum is 50: a blank column or 30 becomes 50, and 75 is kept.
         If FISSO = 0 Or FISSO <= 50 Then FISSO = 50
 
-        ' These read AriType.Astr, not the record just fetched into MyRecordTab. Unlike the floors
-        ' above, the default replaces only an exact 0 (a blank or non-numeric column). A negative
-        ' value is kept as read.
-        TrasportoSpavi = Val(Mid(AriType.Astr, 99, 7))
+        ' Unlike the floors above, the default replaces only an exact 0 (a blank or non-numeric
+        ' column). A negative value is kept as read.
+        TrasportoSpavi = Val(Mid(MyRecordTab.astr, 99, 7))
         If TrasportoSpavi = 0 Then TrasportoSpavi = 120
-        TrasportoDonelli = Val(Mid(AriType.Astr, 106, 7))
+        TrasportoDonelli = Val(Mid(MyRecordTab.astr, 106, 7))
         If TrasportoDonelli = 0 Then TrasportoDonelli = 200
 
 
         ' Each surface-treatment coefficient falls back to 0.75 only when its column reads as 0.
-        CoeffThermoguard = Val(Mid(AriType.Astr, 148, 7))               '.other Val 7 riga 6: coefficiente thermoguard
+        CoeffThermoguard = Val(Mid(MyRecordTab.astr, 148, 7))               '.other Val 7 riga 6: coefficiente thermoguard
         If CoeffThermoguard = 0 Then CoeffThermoguard = 0.75
-        CoeffBlygoldXT = Val(Mid(AriType.Astr, 155, 7))                 '.other Val 8 riga 6: coefficiente blygold
+        CoeffBlygoldXT = Val(Mid(MyRecordTab.astr, 155, 7))                 '.other Val 8 riga 6: coefficiente blygold
         If CoeffBlygoldXT = 0 Then CoeffBlygoldXT = 0.75
-        CoeffEnergyGuard = Val(Mid(AriType.Astr, 162, 7))               '.other Val 9 riga 6: coefficiente energy guard
+        CoeffEnergyGuard = Val(Mid(MyRecordTab.astr, 162, 7))               '.other Val 9 riga 6: coefficiente energy guard
         If CoeffEnergyGuard = 0 Then CoeffEnergyGuard = 0.75
-        CoeffHeresite = Val(Mid(AriType.Astr, 169, 7))                  '.other Val 10 riga 6: coefficiente realitè heresite
+        CoeffHeresite = Val(Mid(MyRecordTab.astr, 169, 7))                  '.other Val 10 riga 6: coefficiente realitè heresite
         If CoeffHeresite = 0 Then CoeffHeresite = 0.75
 
 
