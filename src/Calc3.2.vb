@@ -733,6 +733,8 @@ Partial Public Class Calc3
         ERMESG = AriType.fl.V1 + AriType.fl.F4 + AriType.fl.V2 + AriType.fl.F5 + AriType.fl.V3
 
         NFL = CInt(Val(AriType.fl.V6)) 'aggiunto per poter rasterizzare 16/10/2006
+        ' As in FluidProps, a zero start record marks a fluid without data: only its name is given.
+        If NFL = 0 Then ARI.ErMesg = ERMESG : Exit Sub
 
         'the temp min or already a concentration
         FileGet(112, AriType.fl, NFL)
@@ -749,6 +751,8 @@ Partial Public Class Calc3
 
 
         If INT_ = 1 Then         'Data with Percentage Concentrations 
+            ' The temperature row comes first, as FluidProps reads it; the concentrations follow.
+            FileGet(112, AriType.fl, -1)
             FileGet(112, AriType.fl, -1)
             IPCL = CInt(Val(AriType.fl.C2))
             ERMESG = ERMESG + " " + vbTab + RTrim(LTrim(AriType.fl.V1)) + "%" + " - "
