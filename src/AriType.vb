@@ -188,7 +188,7 @@ Public Module AriType
         Dim MaxPitchSTD As Single        ' Valore pitch corrente max std
         Dim MaxPitchALT As Single        ' Valore pitch corrente max std
         Dim MaxPitchROW1 As Single       ' Valore pitch corrente max std
-        Dim Thickn As Single            ' Spessore standard corrente
+        Dim Thickn As Double            ' Spessore standard corrente
         Dim StdThickn As Single         ' Thickness suggerito dal programma
         Dim CollarType As Integer
         Dim MATER As Integer          ' "1=AlMg3 8=Alu-Ver Alluminio inizia 10 filo

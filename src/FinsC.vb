@@ -9,7 +9,7 @@ Public Class FinsC
 
         Dim C, I As Integer
         Dim F As Single
-        Dim MatB(7) As Single
+        Dim MatB(7) As Double
         AvailFinMat = 0
         MatB(1) = 0.1
         MatB(2) = 0.12

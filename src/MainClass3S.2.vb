@@ -1259,10 +1259,12 @@ Partial Public Class MainClass3S
                             OutData.TipoCalc = "EUROVENT Cert. "
                         Else
                             OutData.TipoCalc = "EUROVENT without certification "
-                            ' Notice 089 is written without checking for an earlier code, so it
-                            ' replaces any message set above, including 029.
-                            B.ErCode = "089"
-                            B.ErMesg = "calculation performed according to EUROVENT method but without certification"
+                            ' Notice 089 replaces any message set above, including 029, but not a
+                            ' protection error, which always wins.
+                            If Not ProType.ErrProt Then
+                                B.ErCode = "089"
+                                B.ErMesg = "calculation performed according to EUROVENT method but without certification"
+                            End If
                         End If
                     ElseIf B.Dati.ConstrOpt1 = "4" Then
                         OutData.TipoCalc = "Tested  "

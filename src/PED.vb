@@ -162,17 +162,18 @@ Public Class PED
 
             ' Stainless ED and CO units are caught here before the copper and general stainless
             ' branches, so they are sized from metric diameters only and an inch size matches
-            ' nothing.
-            If Diam = "18" Then
+            ' nothing. 27 and 33 are the two smallest stainless connections Calc5.P60Evap gives
+            ' (DN 20 and DN 25).
+            If Trim(Diam) = "18" Then
                 jDiam = 1
                 DiamTubCollMM = 15
             ElseIf Trim(Diam) = "22" Then
                 jDiam = 2
                 DiamTubCollMM = 15
-            ElseIf Trim(Diam) = "28" Then
+            ElseIf Trim(Diam) = "28" Or Trim(Diam) = "27" Then
                 jDiam = 3
                 DiamTubCollMM = 20
-            ElseIf Trim(Diam) = "35" Or Diam = "36" Then
+            ElseIf Trim(Diam) = "35" Or Trim(Diam) = "36" Or Trim(Diam) = "33" Then
                 jDiam = 4
                 DiamTubCollMM = 25
             ElseIf Trim(Diam) = "42" Then
@@ -190,13 +191,13 @@ Public Class PED
             ElseIf Trim(Diam) = "66" Then
                 jDiam = 9
                 DiamTubCollMM = 65
-            ElseIf Trim(Diam) = "75" Or Diam = "76" Then
+            ElseIf Trim(Diam) = "75" Or Trim(Diam) = "76" Then
                 jDiam = 10
                 DiamTubCollMM = 65
-            ElseIf Trim(Diam) = "89" Or Diam = "90" Then
+            ElseIf Trim(Diam) = "89" Or Trim(Diam) = "90" Then
                 jDiam = 11
                 DiamTubCollMM = 80
-            ElseIf Trim(Diam) = "108" Or Diam = "114" Then
+            ElseIf Trim(Diam) = "108" Or Trim(Diam) = "114" Then
                 jDiam = 12
                 DiamTubCollMM = 100
             End If
@@ -704,7 +705,7 @@ Public Class PED
             MatrPRESS = "1.00 2.00 3.00 4.00 5.00 6.00 7.00 8.00 9.00 10.0 11.0 12.0 13.0 14.0 16.0 18.0 20.0 22.0 24.0 26.0 28.0 30.0 32.0 ****"
             ' pressure determination
 
-            For i = 1 To 23
+            For i = 1 To 24
                 ' Example: i = 3 reads "144  " and "3.00 ". A PsPrj of 4.6 becomes 5.00 with
                 ' temperature 159.
                 StrConn = Mid(MatrTEMP, (i - 1) * 5 + 1, 5)

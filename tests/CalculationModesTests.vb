@@ -1,0 +1,66 @@
+Imports Xunit
+
+''' <summary>
+''' Calculation modes (job 6): standard, tested with the SCARTO tolerance and EUROVENT, for a water
+''' and a refrigerant coil of geometry 1; the labels TreSTc reports for them; overall against
+''' finned dimensions.
+''' </summary>
+Public Class CalculationModesTests
+
+    Private Shared Function Rated(d As Types.CoilInputData, calcType As Integer, Optional scarto As Single = 0) As AriType.Aridata
+        d.CalcType = calcType : d.SCARTO = scarto
+        Dim B = Coil.Fill(d)
+        Coil.Calculate(B)
+        Assert.Equal("", B.ErMesg.Trim)
+        Return B
+    End Function
+
+    Private Shared Function R410AEvaporator() As Types.CoilInputData
+        Dim d = Coil.WaterCooling() : d.FunctionType = 4 : d.FluidNumber = 5 : d.TEIn = 5 : d.DWIn = 0
+        Return d
+    End Function
+
+    <Fact>
+    Public Sub TestedAndEuroventAgreeWithStandard()
+        For Each d In {Coil.WaterCooling(), R410AEvaporator()}
+            Dim standard = Rated(d, 0).ReqPowerKcalh
+            Dim tested = Rated(d, 1).ReqPowerKcalh
+            Dim eurovent = Rated(d, 2)
+            Assert.InRange(tested, standard * 0.8, standard * 1.25)
+            Assert.InRange(eurovent.ReqPowerKcalh, standard * 0.8, standard * 1.25)
+            Assert.Equal("-5", eurovent.Dati.TOLER)                    ' EUROVENT geometry 1: tolerance -5 %, FC 1.1
+            Assert.Equal("1.1", eurovent.Dati.FC)
+            ' The tested mode takes its tolerance from SCARTO: a negative one lowers the capacity.
+            Assert.True(Rated(d, 1, -10).ReqPowerKcalh < tested)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub LabelsReportedByTreSTc()
+        For Each c In {New With {.Coil = Coil.WaterCooling(), .Type = 0, .Label = "Standard"},
+                       New With {.Coil = Coil.WaterCooling(), .Type = 1, .Label = "Tested"},
+                       New With {.Coil = Coil.WaterCooling(), .Type = 2, .Label = "EUROVENT Cert."},
+                       New With {.Coil = R410AEvaporator(), .Type = 2, .Label = "EUROVENT without certification"}}
+            Dim d = c.Coil : d.CalcType = c.Type : d.SCARTO = -5
+            Dim inData As Object = d
+            Dim outData As Object = New Types.CoilOutputData()
+            MainClass3S.SubClass1.TreSTc(inData, outData)
+            Dim o As Types.CoilOutputData = outData
+            Assert.Equal(c.Label, o.TipoCalc.Trim)
+            Assert.Equal("163", o.ERCode)                               ' the licence error wins over notice 089
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub OverallDimensionsHoldTheFrame()
+        Dim d = Coil.WaterCooling() : d.UpperBorder = 50 : d.LowerBorder = 50
+        Dim finned = Rated(d, 0)
+        d.Overall = 1
+        Dim overall = Rated(d, 0)
+        ' Finned: 1000 x 600 is the finned face. Overall: 1000 x 600 is the outside of the coil.
+        Assert.Equal(600, CInt(finned.EffectiveFaceHi))
+        Assert.True(finned.CoilFTB > 600)
+        Assert.True(overall.CoilFTA <= 1000 And overall.CoilFTB <= 600)
+        Assert.True(overall.FaceM2 < finned.FaceM2 And overall.ReqPowerKcalh < finned.ReqPowerKcalh)
+    End Sub
+End Class
