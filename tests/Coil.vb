@@ -25,10 +25,12 @@ Public Module Coil
         With B.Dati
             .Cliente = "" : .riferim = "" : .data1 = "" : .UNIT = "1" : .rifDisk = "" : .data2 = ""
             .m3h = Format(d.AQIn, "0.000") : .KGM3 = "" : .kgh = ""
-            .T1 = Format(d.T1, "0.000") : .UR1 = Format(d.UR1, "0.00") : .TBU1 = Format(d.WB1, "0.00")
+            .T1 = Format(d.T1, "0.000") : If .T1 = "0.000" Then .T1 = "0.0001"
+            .UR1 = Format(d.UR1, "0.00") : .TBU1 = Format(d.WB1, "0.00")
             .J1 = "" : .T2 = Format(d.t2in, "0.00") : .UR2 = Format(d.U2In, "0.00") : .TBU2 = "" : .J2 = ""
             .KCALH = Format(d.PotRIn, "0.000")
-            .TE = Format(d.TEIn, "000.00") : .TU = Format(d.TUIn, "000.00") : .litrih = Format(d.WQIn, "00.000")
+            .TE = Format(d.TEIn, "000.00") : If .TE = "000.00" Then .TE = "0.0001"
+            .TU = Format(d.TUIn, "000.00") : .litrih = Format(d.WQIn, "00.000")
             If .TU = "000.00" And .litrih = "00.000" Then .TU = "0.0001"
             .NCI = Format(d.NCIn, "0") : .DpwMax = Format(d.DWIn, "00.0") : .ProgVersion = "3"
             .PressVapore = "" : .TMED = Format(d.GLYCOLTEMP, "0.00") : .numRefrig = "" : .trtv = ""
