@@ -2,9 +2,12 @@ Imports Xunit
 
 ''' <summary>
 ''' Refrigerant coils (job 4) through the calculation stages behind the licence check: the R410A
-''' evaporator with its capillaries and the R410A condenser.
+''' evaporator with its capillaries and the R410A condenser, the coils of the four refrigerants
+''' whose tables were added (R22, R404A, R407F, R427A), and the branches their classes share.
 ''' </summary>
 Public Class RefrigerantCoilTests
+
+    Public Delegate Sub ThermCaract(ByRef ARI As AriType.Aridata)
 
     Friend Shared Function Refrigerant(fluidNumber As Integer, te As Single, Optional t1 As Single = 27) As AriType.Aridata
         Dim d = Coil.WaterCooling() : d.FunctionType = 4 : d.FluidNumber = fluidNumber : d.TEIn = te : d.T1 = t1 : d.DWIn = 0
@@ -38,4 +41,71 @@ Public Class RefrigerantCoilTests
         Assert.Equal(1.0F, B.RC)
         Assert.InRange(AriType.PsPrj, 30.1, 30.3)                       ' (2.7261 MPa x 10 - 1) x 1.15
     End Sub
+
+    ' Evaporators: PressFreon is the table's (dew) pressure at TE read as six characters, in bar.
+    <Fact>
+    Public Sub R22Evaporator()
+        Dim B = Refrigerant(1, -10)
+        Assert.Equal("R22", B.RefrigNam.Trim)
+        Assert.Equal(3.547F, AriType.PressFreon, 3)                    ' 0.35479 MPa at -10 °C
+    End Sub
+
+    <Fact>
+    Public Sub R404AEvaporator()
+        Dim B = Refrigerant(4, -10)
+        Assert.Equal("R404A", B.RefrigNam.Trim)
+        Assert.Equal(4.299F, AriType.PressFreon, 3)                    ' dew 0.42998 MPa at -10 °C
+    End Sub
+
+    <Fact>
+    Public Sub R407FEvaporator()
+        Dim B = Refrigerant(6, 5)
+        Assert.Equal("R407F", B.RefrigNam.Trim)
+        Assert.Equal(6.181F, AriType.PressFreon, 3)                    ' dew 0.6181 MPa at 5 °C
+        Assert.Equal(5.4F, B.EnvelopDrop)                               ' glide of the 6 °C row
+    End Sub
+
+    <Fact>
+    Public Sub R427AEvaporator()
+        Dim B = Refrigerant(9, 5)
+        Assert.Equal("R427A", B.RefrigNam.Trim)
+        Assert.Equal(5.328F, AriType.PressFreon, 3)                    ' dew 0.5328 MPa at 5 °C
+    End Sub
+
+    <Fact>
+    Public Sub SharedBranchesOfTheNewTables()
+        Dim classes As ThermCaract() = {AddressOf FREON_R22.R22_ThermCaract, AddressOf FREON_R404A.R404A_ThermCaract,
+                                        AddressOf FREON_R407F.R407F_ThermCaract, AddressOf FREON_R427A.R427A_ThermCaract}
+        For Each caract In classes
+            ' Below the table (-20 °C): 048, results cleared.
+            Dim A = Saturated(2, -21, 30)
+            caract(A)
+            Assert.Equal("048", A.ErCode)
+            Assert.Equal(0.0F, A.LiqDensity)
+            ' Evaporating at 60 °C puts the design pressure, from the 65 °C row, past the table's limit: 084.
+            A = Saturated(2, 60, 30)
+            caract(A)
+            Assert.Equal("084", A.ErCode)
+            Assert.Equal(">>", A.PreMax)
+            ' Heating (condensing) at 45 °C with gas at 70 °C: latent heat plus superheat, design
+            ' pressure from the 45 °C row, and a design temperature above 45 °C.
+            A = Saturated(1, 45, 70)
+            caract(A)
+            Assert.Equal("", A.ErCode)
+            Assert.InRange(A.EvapoDeltEnt, 25, 50)                       ' kcal/kg
+            Assert.Equal(A.EvapoDeltEnt + A.CpRefGas * 25, A.FreonDJ, 3)
+            Assert.InRange(AriType.PsPrj, 15, 25)
+            Assert.True(AriType.TsPrj > 45)
+            A = Saturated(1, 45, 71)
+            caract(A)
+            Assert.Equal("048", A.ErCode)                               ' gas above the table
+        Next
+    End Sub
+
+    Private Shared Function Saturated(heatOrCool As Integer, te As Single, tu As Single) As AriType.Aridata
+        Dim A As AriType.Aridata
+        A.ErCode = "" : A.ErMesg = "" : A.Dati.Ricircolo = "1"
+        A.HeatOrCool = heatOrCool : A.TE = te : A.TU = tu : A.FluidSaturTemp = te
+        Return A
+    End Function
 End Class
