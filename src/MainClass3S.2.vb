@@ -1075,9 +1075,9 @@ Partial Public Class MainClass3S
             Dim CoilModel As String
             ' The model string is built when there is no error, only notice 029, 083 or 085, or a
             ' protection error after the stages set the tube code (a rejected input leaves TubMat
-            ' 0, which AirUt3.TubMat cannot name). Its layout is "<PASSO> <FunctionString> <rows>R-<NT>T-<IA>A-<PA>Pa
-            ' <tube>/<fin>". For example, 4 rows, 20 tubes, IA 1000 and 2.5 mm give
-            ' "4R-20T-1000A-2.5Pa", and a half row prints "1/2" instead of the row count.
+            ' 0, which AirUt3.TubMat cannot name). Its layout is "<PASSO> <FunctionString>
+            ' <rows>R-<NT>T-<IA>A-<PA>Pa <tube>/<fin>". For example, 4 rows, 20 tubes, IA 1000 and
+            ' 2.5 mm give "4R-20T-1000A-2.5Pa", and a half row prints "1/2" instead of the row count.
             If (B.ErCode.Trim() = "" And B.ErMesg.Trim = "") Or B.ErCode = "029" Or B.ErCode = "083" Or B.ErCode = "085" Or (ProType.ErrProt And B.TubMat > 0) Then
                 CoilModel = Trim(B.PASSO) & " "
                 CoilModel = CoilModel & Trim(B.FunctionString) & " "
