@@ -23,11 +23,13 @@ Public Class CalculationModesTests
     <Fact>
     Public Sub TestedAndEuroventAgreeWithStandard()
         For Each d In {Coil.WaterCooling(), R410AEvaporator()}
-            Dim standard = Rated(d, 0).ReqPowerKcalh
+            Dim standard = Rated(d, 0)
             Dim tested = Rated(d, 1).ReqPowerKcalh
             Dim eurovent = Rated(d, 2)
-            Assert.InRange(tested, standard * 0.8, standard * 1.25)
-            Assert.InRange(eurovent.ReqPowerKcalh, standard * 0.8, standard * 1.25)
+            Assert.InRange(tested, standard.ReqPowerKcalh * 0.8, standard.ReqPowerKcalh * 1.25)
+            ' EUROVENT uses its own correlations, the standard mode wgeom.dat's figures.
+            Assert.InRange(eurovent.ReqPowerKcalh, standard.ReqPowerKcalh * 0.8, standard.ReqPowerKcalh * 1.25)
+            Assert.InRange(eurovent.DPAmmH2O, standard.DPAmmH2O * 0.7, standard.DPAmmH2O * 1.4)
             Assert.Equal("-5", eurovent.Dati.TOLER)                    ' EUROVENT geometry 1: tolerance -5 %, FC 1.1
             Assert.Equal("1.1", eurovent.Dati.FC)
             ' The tested mode takes its tolerance from SCARTO: a negative one lowers the capacity.
