@@ -464,10 +464,9 @@ L1:
                     Call Calc1.CoilOperationCalc(ARI)
                     If ARI.ErMesg.Trim() <> "" Then Exit Sub
                     Call Calc2.ConclusiveSection(ARI)
-                    ' A clean second pass returns at once and skips MoreOneFinSpCalc and any
-                    ' remaining fin spacings. If the pass fails, control falls through with ErMesg
-                    ' still set.
-                    If ARI.ErMesg.Trim() = "" Then Exit Sub
+                    ' A failed second pass leaves like the other steps; a clean one goes on to
+                    ' MoreOneFinSpCalc.
+                    If ARI.ErMesg.Trim() <> "" Then Exit Sub
                 End If
             End If
 

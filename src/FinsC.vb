@@ -8,7 +8,7 @@ Public Class FinsC
     Public Shared Function AvailFinMat(ByRef ARI As AriType.Aridata) As Object
 
         Dim C, I As Integer
-        Dim F As Single
+        Dim F As Double
         Dim MatB(7) As Double
         AvailFinMat = 0
         MatB(1) = 0.1

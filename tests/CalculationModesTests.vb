@@ -3,7 +3,7 @@ Imports Xunit
 ''' <summary>
 ''' Calculation modes (job 6): standard, tested with the SCARTO tolerance and EUROVENT, for a water
 ''' and a refrigerant coil of geometry 1; the labels TreSTc reports for them; overall against
-''' finned dimensions.
+''' finned dimensions; the water coil on geometries 2-4.
 ''' </summary>
 Public Class CalculationModesTests
 
@@ -50,6 +50,23 @@ Public Class CalculationModesTests
             Dim o As Types.CoilOutputData = outData
             Assert.Equal(c.Label, o.TipoCalc.Trim)
             Assert.Equal("163", o.ERCode)                               ' the licence error wins over notice 089
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub WaterCoilOnTheOtherGeometries()
+        Dim p60 = Rated(Coil.WaterCooling(), 0)
+        For Each g In {New With {.Fixed = 2, .Passo = "P30-16"}, New With {.Fixed = 3, .Passo = "P40-16"},
+                       New With {.Fixed = 4, .Passo = "P30-12"}}
+            Dim d = Coil.WaterCooling() : d.FixedCoilGeom = g.Fixed
+            Dim B = Rated(d, 0)
+            Assert.Equal(g.Passo, B.PASSO.Trim)
+            ' A tube pitch of 30 or 40 mm puts more tubes and fin surface on the same face and rows
+            ' than P60-16's 60 mm: more heat and more air pressure drop.
+            Assert.True(B.ReqPowerKcalh > p60.ReqPowerKcalh And B.DPAmmH2O > p60.DPAmmH2O)
+            Assert.InRange(B.T2Reqrd, 7, 27)                             ' between the water inlet and the air inlet
+            Assert.InRange(B.QW * 5, B.ReqPowerKcalh * 0.98, B.ReqPowerKcalh * 1.02)   ' water side: l/h x 5 K
+            Assert.InRange(B.DPWmH2O * 9.81, 5, 60)                      ' kPa, within DWIn 50 kPa + 20 %
         Next
     End Sub
 

@@ -8,7 +8,8 @@
 ''' </summary>
 Public Module Coil
 
-    ''' <summary>The water cooling coil of shared/JOBS.md.</summary>
+    ''' <summary>A water cooling coil of geometry 1 (P60-16), copper tubes and aluminium fins at
+    ''' 2.5 mm, face 1000 x 600 mm, 4 rows: air 1.39 m3/s at 27 °C / 50 %, water 7 to 12 °C.</summary>
     Public Function WaterCooling() As Types.CoilInputData
         Dim d As Types.CoilInputData
         d.FunctionType = 1 : d.T1 = 27 : d.UR1 = 50 : d.TEIn = 7 : d.TUIn = 12 : d.AQIn = 1.39
@@ -108,8 +109,10 @@ Public Module Coil
         Return If(pa <= 4, 0.12, 0.23)
     End Function
 
-    ''' <summary>Runs PrelimDefs, CheckDataCycle and CalcoloBatterie (and DimensCalc for CalcType 0) as TreSTc does.</summary>
+    ''' <summary>Runs the tube-thickness check of refrigerant coils with copper tubes, PrelimDefs,
+    ''' CheckDataCycle and CalcoloBatterie (and DimensCalc for CalcType 0) as TreSTc does.</summary>
     Public Sub Calculate(ByRef B As AriType.Aridata, Optional sizing As Boolean = True)
+        If B.Dati.FluidoInt = "4" And (B.Dati.MatTubi = "1" Or B.Dati.MatTubi = "2") Then MainClass3S.SubClass1.CheckSpessTubi_Freon(B)
         If B.ErCode.Trim = "" And B.ErMesg.Trim = "" Then Calc2.PrelimDefs(B)
         If B.ErCode.Trim = "" And B.ErMesg.Trim = "" Then AirUt3.CheckDataCycle(B)
         If B.ErCode.Trim = "" And B.ErMesg.Trim = "" Then

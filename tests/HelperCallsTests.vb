@@ -32,8 +32,8 @@ Public Class HelperCallsTests
         FinsC.StdFinThik(F)
         Assert.Equal(0.18F, F.FinCod.StdThickn)                          ' thinnest that fits 5 mm
         Assert.Equal(-1, CInt(FinsC.AvailFinMat(F)))
-        F.FinCod.Thickn = 0.23 : FinsC.MaxFinPitch(F)
-        Assert.Equal(7.0F, F.FinCod.MaxPitchSTD)
+        FinsC.MaxFinPitch(F)                                             ' on the 0.18 that AvailFinMat restores
+        Assert.Equal(5.0F, F.FinCod.MaxPitchSTD)
         F.PASSO = "P99-99" : FinsC.MaxFinPitch(F)
         Assert.Equal(-1.0F, F.FinCod.MaxPitchSTD)                        ' unknown geometry
 

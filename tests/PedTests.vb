@@ -17,12 +17,24 @@ Public Class PedTests
     Private Shared Function R410ACondenser(tubes As Integer, Optional big As Boolean = False) As Types.CoilInputData
         Dim d = Coil.WaterCooling() : d.FunctionType = 4 : d.FluidNumber = 5 : d.TEIn = 45 : d.T1 = 30 : d.DWIn = 0
         d.TubeMaterial = tubes
-        If big Then d.LAIn = 4000 : d.HBIn = 2400 : d.AQIn = 20 : d.NRIn = 10 : d.CollMat = 1
+        If tubes = 1 Then d.TubeThick = 0.7                             ' copper: R410A at 45 °C needs 0.7 mm
+        If big Then d.LAIn = 4000 : d.HBIn = 2400 : d.AQIn = 20 : d.NRIn = 8 : d.CollMat = 1
         Return d
     End Function
 
     <Fact>
     Public Sub CategoryAfterTheCalculation()
+        ' TreSTc reports the PED figures of the R410A condenser below from its own calculation
+        ' (then the licence error), whatever ran before it.
+        Dim inData As Object = R410ACondenser(1)
+        Dim outData As Object = New Types.CoilOutputData()
+        MainClass3S.SubClass1.TreSTc(inData, outData)
+        Dim o As Types.CoilOutputData = outData
+        Assert.Equal("163", o.ERCode)
+        Assert.StartsWith("30.2", o.PressProject)
+        Assert.Equal("NON pericoloso", o.ClassFluido)
+        Assert.Equal("2", o.GruppoFluido.Trim)
+
         ' Water coil: design pressure floor 10 bar at 100 °C, harmless fluid of group 2.
         Dim B = Checked(Coil.WaterCooling())
         Assert.Equal("Art. 4.3", B.CatPed)
@@ -47,15 +59,6 @@ Public Class PedTests
         Assert.Equal("Cat. 1", B.CatPed)
         Assert.Equal("029", B.ErCode)
         Assert.Equal(0.0F, B.Prezzo)
-
-        ' TreSTc maps the same figures to OutData.
-        Dim inData As Object = R410ACondenser(1)
-        Dim outData As Object = New Types.CoilOutputData()
-        MainClass3S.SubClass1.TreSTc(inData, outData)
-        Dim o As Types.CoilOutputData = outData
-        Assert.StartsWith("30.2", o.PressProject)
-        Assert.Equal("NON pericoloso", o.ClassFluido)
-        Assert.Equal("2", o.GruppoFluido.Trim)
     End Sub
 
     <Fact>

@@ -9,8 +9,9 @@ Public Class RefrigerantCoilTests
 
     Public Delegate Sub ThermCaract(ByRef ARI As AriType.Aridata)
 
-    Friend Shared Function Refrigerant(fluidNumber As Integer, te As Single, Optional t1 As Single = 27) As AriType.Aridata
+    Friend Shared Function Refrigerant(fluidNumber As Integer, te As Single, Optional t1 As Single = 27, Optional tubeThick As Single = 0) As AriType.Aridata
         Dim d = Coil.WaterCooling() : d.FunctionType = 4 : d.FluidNumber = fluidNumber : d.TEIn = te : d.T1 = t1 : d.DWIn = 0
+        d.TubeThick = tubeThick
         Dim B = Coil.Fill(d)
         Coil.Calculate(B)
         Assert.Equal("", B.ErMesg.Trim)
@@ -35,11 +36,28 @@ Public Class RefrigerantCoilTests
 
     <Fact>
     Public Sub R410ACondenser()
-        Dim B = Refrigerant(5, 45, 30)
+        ' Copper tubes: R410A condensing at 44-54 °C on geometry 1 needs 0.7 mm; the default 0.4 mm gets 021.
+        Dim d = Coil.WaterCooling() : d.FunctionType = 4 : d.FluidNumber = 5 : d.TEIn = 45 : d.T1 = 30 : d.DWIn = 0
+        Dim thin = Coil.Fill(d)
+        Coil.Calculate(thin)
+        Assert.Equal("021", thin.ErCode)
+        Dim B = Refrigerant(5, 45, 30, 0.7)
         Assert.Equal("CO", B.FunctionString.Trim)
         Assert.True(B.T2Reqrd > B.T1 And B.T2Reqrd < B.TE)
         Assert.Equal(1.0F, B.RC)
         Assert.InRange(AriType.PsPrj, 30.1, 30.3)                       ' (2.7261 MPa x 10 - 1) x 1.15
+    End Sub
+
+    <Fact>
+    Public Sub EvaporatorThatTakesTheSecondCapacityPass()
+        ' R22 at 3 °C with 4 rows needs more rows than it has (NrReq above NR x 1.005), so
+        ' CicloFinSpac calculates it again on its circuits and goes on to the circuit check and
+        ' the capillaries.
+        Dim B = Refrigerant(1, 3)
+        Assert.True(B.NrReq > B.NR * 1.005)
+        Assert.True(B.Capil.DiamOut > 0)
+        PED.CheckPED(B)
+        Assert.Equal("Art. 4.3", B.CatPed)
     End Sub
 
     ' Evaporators: PressFreon is the table's (dew) pressure at TE read as six characters, in bar.
