@@ -153,7 +153,7 @@ Shared Sub CalcWithOverallDim(ByRef ARI As AriType.Aridata)
         Else
             AripNEW = CSng(ARI.OverallA - (ARI.CoilFTA - ARI.IA))
         End If
-        ' The face height moves by one tube pitch (40, 60 or 30 mm) toward OverallB; geometry 2
+        ' The face height moves by one tube pitch (40 or 60 mm, else the PASSO pitch) toward OverallB; geometry 2
         ' counts twice the tubes per pitch.
         If ARI.CoilFTB > ARI.OverallB Then
             If ARI.Geometria = 10 Then
@@ -168,9 +168,9 @@ Shared Sub CalcWithOverallDim(ByRef ARI As AriType.Aridata)
                     ARI.NT = ARI.NT * 2
                 End If
             Else
-                ARI.EffectiveFaceHi = ARI.EffectiveFaceHi - 30
+                ARI.EffectiveFaceHi = ARI.EffectiveFaceHi - Val(Mid(Trim(ARI.PASSO), 2, 2))
                 ARI.QuotB = ARI.EffectiveFaceHi
-                ARI.NT = ARI.EffectiveFaceHi / 30
+                ARI.NT = ARI.EffectiveFaceHi / Val(Mid(Trim(ARI.PASSO), 2, 2))
             End If
         ElseIf ARI.CoilFTB < ARI.OverallB Then
             If ARI.Geometria = 10 Then
@@ -189,10 +189,10 @@ Shared Sub CalcWithOverallDim(ByRef ARI As AriType.Aridata)
                     End If
                 End If
             Else
-                If ARI.OverallB - ARI.CoilFTB >= 30 Then
-                    ARI.EffectiveFaceHi = ARI.EffectiveFaceHi + 30
+                If ARI.OverallB - ARI.CoilFTB >= Val(Mid(Trim(ARI.PASSO), 2, 2)) Then
+                    ARI.EffectiveFaceHi = ARI.EffectiveFaceHi + Val(Mid(Trim(ARI.PASSO), 2, 2))
                     ARI.QuotB = ARI.EffectiveFaceHi
-                    ARI.NT = ARI.EffectiveFaceHi / 30
+                    ARI.NT = ARI.EffectiveFaceHi / Val(Mid(Trim(ARI.PASSO), 2, 2))
                 End If
             End If
         End If
@@ -560,7 +560,7 @@ Shared Sub Nucleo(ByRef ARI As AriType.Aridata)
         CoolingSectionA(ARI)
         CoolingRowsCycle(ARI)
         If ARI.NR2 > 0 Then
-            If ARI.NR > ARI.NR2 Then
+            If ARI.NR >= ARI.NR2 And ARI.CalcPower <= ARI.ReqPowerKcalh And ARI.ErMesg.Trim = "" Then
                 If ARI.ResaMax Then
                     ARI.NR = ARI.NR2
                 Else
@@ -576,7 +576,7 @@ Shared Sub Nucleo(ByRef ARI As AriType.Aridata)
         Calc2.HeatingDTM(ARI)
         HeatingRowsCycle(ARI)
         If ARI.NR2 > 0 Then
-            If ARI.NR > ARI.NR2 Then
+            If ARI.NR >= ARI.NR2 And ARI.CalcPower <= ARI.ReqPowerKcalh And ARI.ErMesg.Trim = "" Then
                 If ARI.ResaMax Then
                     ARI.NR = ARI.NR2
                 Else
@@ -927,7 +927,7 @@ Shared Sub FaceDimens(ByRef ARI As AriType.Aridata)
                             ARI.BordoInf = Int(SmallV)
                         ElseIf ARI.OverallB - ARI.QuotB - ARI.BordoSup - ARI.BordoInf >= 10 Then
                             ARI.BordoSup = Int((ARI.OverallB - ARI.QuotB - ARI.BordoSup - ARI.BordoInf) / 2) + ARI.BordoSup
-                            ARI.BordoInf = Int((ARI.OverallB - ARI.QuotB - ARI.BordoSup - ARI.BordoInf) / 2) + ARI.BordoInf
+                            ARI.BordoInf = Int(ARI.OverallB - ARI.QuotB - ARI.BordoSup)
                         ElseIf ARI.BordoSup < ARI.BordoInf Then
                             ARI.BordoSup = Int(ARI.OverallB - ARI.QuotB - ARI.BordoInf)
                         Else
