@@ -16,7 +16,7 @@ Public Class Calc2
 
         ' Sets FinSpac, the spacings, the tube counts and DiamE, which the bare-tube test and
         ' AriGeomCalc read. It must run first.
-        Call ConvGeoData(ARI)
+        If ConvGeoData(ARI) <> 0 Then Exit Sub
 
         If ARI.FinSpac < 0.1 Then
             Call BareTubeParm(ARI)
@@ -661,7 +661,7 @@ Public Class Calc2
                 ARI.FunctionString = "CO"
             Else
                 ARI.FunctionString = "ED"   '/rf
-                ' CoilFeedCode 2 is set in IntroductiveSection when Ricircolo is not 1.
+                ' CoilFeedCode 2 is set in IntroductiveSection when Ricircolo is neither 0 nor 1.
                 If ARI.CoilFeedCode = 2 Then
                     ARI.FunctionString = "P"
                 End If
@@ -684,7 +684,7 @@ Public Class Calc2
                 ' Scales the drop by (NT/(NT+HalfTubeHeight))^DpaVelExpo. NT 20 with
                 ' HalfTubeHeight 1 and exponent 2 gives 0.907.
                 ARI.DPAmmH2O = ARI.NT / (ARI.NT + ARI.HalfTubeHeight)
-                ARI.DPAmmH2O = ARI.AirPressDrop * (ARI.DPAmmH2O ^ ARI.DpaVelExpo)
+                ARI.DPAmmH2O = ARI.AirPressDrop / ARI.PRESS * (ARI.DPAmmH2O ^ ARI.DpaVelExpo)
             End If
         End If
 
@@ -824,7 +824,7 @@ Public Class Calc2
                     ' freon serpentine pre heating gas only pre heating
                     ARI.GasInFract = 1
                     ARI.GasOutFract = 0
-                ElseIf inptf <> 1 Then
+                ElseIf inptf <> 1 And inptf <> 0 Then
                     ARI.CoilFeedCode = 2
                     If ARI.TU > ARI.TE Then ARI.TU = ARI.TE
                     ' Ricircolo 4 gives an outlet gas fraction of 0.25.
