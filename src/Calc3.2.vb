@@ -676,14 +676,14 @@ Partial Public Class Calc3
         ' reopened.
         If AriType.IsOpen = 1234 Then Return
 
-        AriType.IsOpen = 1234
-
         FileClose(112)
 
         ' fluids.dat is found relative to the working directory and read as 58-byte records,
         ' read-only and shared. A file with another record length is misread.
         FileOpen(112, "fluids.dat", OpenMode.Random, _
                   OpenAccess.Read, OpenShare.Shared, 58)
+
+        AriType.IsOpen = 1234
 
 
         ']
