@@ -200,6 +200,7 @@ Partial Public Class Calc3
                     AriType.DPariaSecca = AriType.DPariaSecca * BLOB1
                     AriType.DPariacalc = AriType.DPariacalc * BLOB1
                 ElseIf RTrim(ARI.REGISTRATION.Cliente) = "EUROVENT" Or ARI.Dati.ConstrOpt1 = "8" Then '16/06/2016
+                    ARI.AirPressDrop = ARI.AirPressDrop / 0.95
                     AriType.DPariaSecca = AriType.DPariaSecca / 0.95
                     AriType.DPariacalc = AriType.DPariacalc / 0.95
                     ' An RC of exactly 0.9 gets neither factor.
