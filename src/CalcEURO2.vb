@@ -293,6 +293,8 @@ Public Class CalcEuro2
                 ARI.HB = ARI.H2
                 ARI.BAGN = "DRY"
                 ARI.TWB = ARI.TW1
+            Else
+                ARI.TWB = ARI.TW2 - ARI.Y * (ARI.H1 - ARI.HB)
             End If
 
             ARI.QTD = ARI.WA * (ARI.H1 - ARI.HB)
@@ -318,7 +320,7 @@ Public Class CalcEuro2
 
         CalcEuro6.SurfTempAtInlet(ARI)
         ' After SurfTempAtInlet, a non-spray coil is marked TOT only when TS1 is below T21.
-        ARI.BAGN = "PAR"
+        If ARI.IsSprayCoil Or ARI.BAGN <> "DRY" Then ARI.BAGN = "PAR"
 
         If ARI.HB >= ARI.H1 Then        'tutta sec
             If ARI.IsSprayCoil Then
