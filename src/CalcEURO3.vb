@@ -30,6 +30,7 @@ Public Class CalcEuro3
         If ARI.CATALOGO Then
             ARI.VW = 1.2192
             ARI.NC = ARI.WW / ATUBTOT / ARI.VW * 1000
+            ARI.AIX = ATUBTOT * ARI.NC / 1000000
         Else
             ARI.VW = ARI.WW / ATUBTOT / ARI.NC * 1000
         End If
@@ -139,6 +140,8 @@ Public Class CalcEuro3
                 ARI.HB = ARI.H2
                 ARI.BAGN = "DRY"
                 ARI.TWB = ARI.TW1
+            Else
+                ARI.TWB = ARI.TW2 - ARI.Y * (ARI.H1 - ARI.HB)
             End If
             ARI.QTD = ARI.WA * (ARI.H1 - ARI.HB)
 
