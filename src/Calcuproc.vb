@@ -226,7 +226,7 @@ Public Class CalcEuro4
                 Next
                 ' The wet bulb moved above the start, so the start was low enough.
                 If ARI.T2wb > Tbt Then Exit For
-                Tbt -= 10.0!
+                If M < 5 Then Tbt -= 10.0!
             Next
             ' After all tries the search never moved above its start, so no wet bulb was found.
             If ARI.T2wb = Tbt Then ARI.ErMesg = " ERRORE BULBO UMIDO USCITA"
