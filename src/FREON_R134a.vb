@@ -146,7 +146,7 @@ Module FREON_R134a
         'gj.1.1
         If ARI.HeatOrCool = 2 Then
             'Caso FreonCap
-            If ARI.TE < -20 Then
+            If ARI.TE < -20 Or CInt(ARI.TE) + 5 > 90 Or CInt(ARI.TU) < -20 Or CInt(ARI.TU) > 90 Then
                 ' On every error exit, GasInFract, InletSaturTemp and RefrigNam are left out
                 ' of this reset. ErCode is written only on failure, so after a successful call
                 ' it keeps whatever the caller left in it.
@@ -172,8 +172,8 @@ Module FREON_R134a
                 Exit Sub
             End If
             ' CInt rounds to the nearest whole degree, with halves going to even: TE = 2.5
-            ' uses the 2 row and 3.5 the 4 row. Only TE < -20 is rejected above. TE + 1, TE +
-            ' 5 and TU must also land on rows -20 to 90 for table data to be read.
+            ' uses the 2 row and 3.5 the 4 row. TE < -20, and TE + 5 or TU off rows -20 to 90,
+            ' are rejected above, so TE + 1, TE + 5 and TU all land on table rows.
             FreonDataMaa = rArray(CInt(ARI.TE) + 21)
             FreonDataUp = rArray(CInt(ARI.TE) + 22)
             ' Row TE + 5 is used only for the design pressure and as the start of the TempMax
@@ -280,14 +280,14 @@ Module FREON_R134a
                 TsPrj = 42
             Else
                 ' This steps up one degree at a time from the start row, converting each row's
-                ' pressure like the design pressure but without the 1.15. The loop has no row
-                ' limit of its own and ends only when a row reaches PreMax; rows past 90 are
+                ' pressure like the design pressure but without the 1.15. The loop ends when a
+                ' row reaches PreMax or when it steps past the 90 row; rows past 90 are
                 ' Nothing.
                 Do
                     PressLiq = PressLiq + 1
                     FreonDataPs = rArray(PressLiq + 21)
                     PresLoop = Val(Mid(FreonDataPs, 11, 6)) * 10 - 1
-                    If PresLoop >= Val(ARI.PreMax) Then Exit Do
+                    If PresLoop >= Val(ARI.PreMax) Or PressLiq > 90 Then Exit Do
                 Loop
                 ' The loop stops on the first row at or above PreMax; stepping back one leaves
                 ' the highest whole degree still below it. With PreMax 10.54 and a start at
@@ -300,7 +300,7 @@ Module FREON_R134a
             End If
         Else
             'Caso FreonCda
-            If ARI.TU > 90 Then
+            If ARI.TU > 90 Or CInt(ARI.TE) < -19 Then
                 ' maggiore estremo superiore
                 ARI.ErCode = "048"
                 ARI.ErMesg = "REFRIGERANT DATA NOT FOUND"
@@ -323,9 +323,8 @@ Module FREON_R134a
                 publicPrezzi.ExtraPED = 0
                 Exit Sub
             End If
-            ' Only TU > 90 is rejected in this branch. It reads rows TE and TE - 1, so TE must
-            ' lie from -19 to 90 to read table data. TU enters only through the superheat term
-            ' below.
+            ' TU above 90 and TE below -19 are rejected above, since this branch reads rows TE
+            ' and TE - 1. TU enters only through the superheat term below.
             FreonDataMaa = rArray(CInt(ARI.TE) + 21)
             ' This is the previous degree, so mH2oPerGrado here is a backward difference: at
             ' TE = 40, (1.0166 - 0.9896) * 101.972 = 2.753.
@@ -400,7 +399,7 @@ Module FREON_R134a
                     PressLiq = PressLiq + 1
                     FreonDataPs = rArray(PressLiq + 21)
                     PresLoop = Val(Mid(FreonDataPs, 11, 6)) * 10 - 1
-                    If PresLoop >= Val(ARI.PreMax) Then Exit Do
+                    If PresLoop >= Val(ARI.PreMax) Or PressLiq > 90 Then Exit Do
                 Loop
                 PressLiq = PressLiq - 1
                 Pressione = PressLiq
