@@ -116,7 +116,7 @@ Public Class FREON_R407C
 
         ARI.RefrigNam = "R407C"
         If ARI.HeatOrCool = 2 Then
-            If ARI.TE < -20 Then
+            If ARI.TE < -20 OrElse CInt(ARI.TE) > 65 OrElse CInt(ARI.TU) < -20 OrElse CInt(ARI.TU) > 70 Then
                 ' Code 048 means the temperature is outside the table. Every output is zeroed, the
                 ' limits show ">>" and CatPed shows "??". ErCode is only set on failure, so a
                 ' successful call leaves any earlier code in place.
@@ -244,22 +244,22 @@ Public Class FREON_R407C
                 ' This loop walks up from the row after data until column 3 * 10 - 1 reaches
                 ' PreMax, then steps back one. That leaves the highest row still below PreMax. For
                 ' example, with TE = 19 and PreMax near 10.25, rows 25 to 28 give 9.2, 9.5, 9.8
-                ' and 10.12. Row 29 gives 10.43 and ends the loop, so TempMax is 28. The loop has
-                ' no bound of its own and needs a row at or above PreMax.
+                ' and 10.12. Row 29 gives 10.43 and ends the loop, so TempMax is 28. The loop also
+                ' stops after the last row, leaving TempMax at 70 when no row reaches PreMax.
                 Do
                     Temsat = Temsat + 1
                     Temp2 = Tabella(CInt(Temsat + 21))
                     ttp = Val(Mid(Temp2, 16, 6)) * 10 - 1
-                Loop Until ttp >= Val(ARI.PreMax)
+                Loop Until ttp >= Val(ARI.PreMax) OrElse Temsat + 21 > 91
                 Temsat = Temsat - 1
                 Stringa = CStr(Temsat)
                 ARI.TempMax = CStr(AirUt2.VirgP(Stringa))
                 AriType.TsPrj = Temsat
             End If
         Else
-            ' This branch checks TU, but its rows come from TE and TE - 1, so TE must lie between
-            ' -19 and 70.
-            If ARI.TU > 70 Then
+            ' This branch checks TU, and TE against the first row, since its rows come from TE and
+            ' TE - 1.
+            If ARI.TU > 70 Or CInt(ARI.TE) < -19 Then
                 ARI.ErCode = "048"
                 ARI.ErMesg = "REFRIGERANT DATA NOT FOUND"
                 ARI.GasViscoPoise = 0
@@ -357,7 +357,7 @@ Public Class FREON_R407C
                     Temsat = Temsat + 1
                     Temp2 = Tabella(CInt(Temsat + 21))
                     ttp = Val(Mid(Temp2, 16, 6)) * 10 - 1
-                Loop Until ttp >= Val(ARI.PreMax)
+                Loop Until ttp >= Val(ARI.PreMax) OrElse Temsat + 21 > 91
                 Temsat = Temsat - 1
                 data = CStr(Temsat)
                 ARI.TempMax = CStr(AirUt2.VirgP(data))
