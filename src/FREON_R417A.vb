@@ -117,9 +117,9 @@ Public Class FREON_R417A
         ARI.RefrigNam = "R417A"
         '-----------------------------------------------------------------------------------------------
         If ARI.HeatOrCool = 2 Then
-            ' Only the lower end is checked here. The error is raised before anything but
+            ' Both ends are checked here. The error is raised before anything but
             ' RefrigNam is written.
-            If ARI.TE < -20 Then
+            If ARI.TE < -20 Or CInt(ARI.TE) > 65 Or CInt(ARI.TU) < -20 Or CInt(ARI.TU) > 70 Then
                 ARI.ErCode = "048"
                 ARI.ErMesg = "REFRIGERANT DATA NOT FOUND"
                 ARI.GasViscoPoise = 0
@@ -153,7 +153,7 @@ Public Class FREON_R417A
             ' is the 1 degree row, 4.0.
             RIF06 = Val(Mid(record01, 129, 3))
             ARI.EnvelopDrop = RIF06
-            ' TU + 21 is not range-checked here; TU must lie between -20 and 70.
+            ' TU is checked above to lie between -20 and 70.
             record06 = RIFbip(ARI.TU + 21)
 
             '..............................................dati per cp gas
@@ -227,7 +227,7 @@ Public Class FREON_R417A
             ' decimal point, so PsPrj depends on the text format AirUt2.VirgP returns.
             AriType.PsPrj = Val(ARI.PreMax)
             ' The limit is passed once the TE+5 row reaches 67 degrees (about 28.6; 66 gives about
-            ' 27.9), so TE of 62 and above ends here.
+            ' 27.9), so TE of 62 to 65 ends here.
             If AriType.PsPrj > 28 Then
                 ' Fields not cleared here, such as GasInFract, InletSaturTemp and AriType.PsPrj,
                 ' keep the values computed above.
@@ -272,7 +272,7 @@ Public Class FREON_R417A
                     HFG446 = Val(Mid(record03, 16, 6)) * 10 - 1
                     ' )........................................................ end
                     If HFG446 >= Val(ARI.PreMax) Then Exit Do
-                Loop
+                Loop Until RIFpi > 70
 
                 RIFpi = RIFpi - 1
                 NumeroProve = RIFpi
@@ -281,7 +281,7 @@ Public Class FREON_R417A
             End If
         Else
             '-- riscaldamento-------------------------------------------------------------
-            If ARI.TU > 70 Then
+            If ARI.TU > 70 Or CInt(ARI.TE) < -19 Then
                 ARI.ErCode = "048"
                 ARI.ErMesg = "REFRIGERANT DATA NOT FOUND"
                 ARI.GasViscoPoise = 0
@@ -303,8 +303,8 @@ Public Class FREON_R417A
                 ARI.ExtraPED = 0
                 Exit Sub
             End If
-            ' The TU check above does not cover TE. Rows TE and TE - 1 are read, so TE must lie
-            ' between -19 and 70.
+            ' The check above covers TU and the lower end of TE. Rows TE and TE - 1 are read, so TE
+            ' must lie between -19 and 70.
             record00 = RIFbip(CInt(ARI.TE) + 21)
             record01 = RIFbip(CInt(ARI.TE) - 1 + 21)
             ' Heating takes the last field from the row TE - 1.
@@ -388,7 +388,7 @@ Public Class FREON_R417A
                     record03 = RIFbip(RIFpi + 21)
                     HFG446 = Val(Mid(record03, 16, 6)) * 10 - 1
                     If HFG446 >= Val(ARI.PreMax) Then Exit Do
-                Loop
+                Loop Until RIFpi > 70
                 RIFpi = RIFpi - 1
                 NumeroProve = RIFpi
                 ARI.TempMax = AirUt2.VirgP(NumeroProve)
