@@ -309,7 +309,7 @@ Public Class FREON_R434A
 
         If ARI.HeatOrCool = 2 Then  ' <--------------------------------------------- condensatore -------
 
-            If ARI.TE < -25 Then
+            If ARI.TE < -25 Or CInt(ARI.TU) < -25 Or CInt(ARI.TU) > 70 Then
                 ARI.ErCode = "048"
                 ARI.ErMesg = "REFRIGERANT DATA NOT FOUND"
                 ARI.GasViscoPoise = 0
@@ -430,7 +430,7 @@ Public Class FREON_R434A
             ' With this table the condenser passes up to TE = 60, where row 65 gives (30.425 − 1)
             ' × 1.15 ≈ 33.84. From TE = 61, row 66 gives ≈ 34.61 and fails. The properties already
             ' written are zeroed here.
-            If PsPrj > 34 Then
+            If PsPrj > 34 Or CInt(ARI.TE) + 5 > 70 Then
                 ' Zeroed values together with ">>" and "??" mark the failure in the result.
                 ARI.ErCode = "084"
                 ARI.ErMesg = "REFRIGERANT DATA NOT FOUND - Ps max"
@@ -465,16 +465,16 @@ Public Class FREON_R434A
                 PsPrj = 10
                 Temps9 = 21
             Else
-                ' Steps up one degree until p × 10 − 1 reaches PreMax, then backs off one. TempMax
-                ' is therefore the highest whole degree still below PreMax. The start row is not
-                ' tested; its p × 10 − 1 is below PreMax whenever it is positive, since PreMax is
-                ' 1.15 times that value. For TE = 40 (PreMax ≈ 21.0), 50 °C gives 20.683 and 51 °C
-                ' gives 21.195, so TempMax = 50.
+                ' Steps up one degree until p × 10 − 1 reaches PreMax or the rows run out, then backs
+                ' off one. TempMax is therefore the highest whole degree still below PreMax. The start
+                ' row is not tested; its p × 10 − 1 is below PreMax whenever it is positive, since
+                ' PreMax is 1.15 times that value. For TE = 40 (PreMax ≈ 21.0), 50 °C gives 20.683 and
+                ' 51 °C gives 21.195, so TempMax = 50.
                 Do
                     Temps9 = Temps9 + 1
                     Temps5 = freon_table(CInt(Temps9 + 26))
                     Temps10 = (Val(Mid(Temps5, 15, 6)) * 10) - 1
-                Loop Until Temps10 >= Val(ARI.PreMax)
+                Loop Until Temps10 >= Val(ARI.PreMax) Or Temps9 > 70
                 Temps9 = Temps9 - 1
                 TeStr = CStr(Temps9)
                 ARI.TempMax = CStr(VirgP(TeStr))
@@ -484,9 +484,9 @@ Public Class FREON_R434A
 
         Else                ' <--------------------------------------------------------- evaporatore -------
 
-            ' This guard is on TU, while the rows are read at TE. There is no Exit Sub; the Else
-            ' holds the rest of the branch.
-            If ARI.TU > 70 Then
+            ' This guard is on TU, and on TE at the first row, since rows TE and TE - 1 are read.
+            ' There is no Exit Sub; the Else holds the rest of the branch.
+            If ARI.TU > 70 Or CInt(ARI.TE) < -24 Then
                 ARI.ErCode = "048"
                 ARI.ErMesg = "REFRIGERANT DATA NOT FOUND"
                 ARI.GasViscoPoise = 0
@@ -611,7 +611,7 @@ Public Class FREON_R434A
 
                         Temps10 = (Val(Mid(Temps5, 15, 6)) * 10) - 1
 
-                    Loop Until Temps10 >= Val(ARI.PreMax)
+                    Loop Until Temps10 >= Val(ARI.PreMax) Or Temps9 > 70
                     Temps9 = Temps9 - 1
                     TeStr = CStr(Temps9)
                     ARI.TempMax = CStr(VirgP(TeStr))
