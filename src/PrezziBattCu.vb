@@ -1630,7 +1630,7 @@ Public Class PrezziBattCu
          publicPrezzi.TotCostiBattCalc = publicPrezzi.TotCostiBattCalc - CostoAlette
       End If
 
-      ARI.Prezzo = (publicPrezzi.TotCostiBattCalc + publicPrezzi.ExtraFlangeTot + publicPrezzi.ExtraVictaulicTot) / CoeffCor
+      ARI.Prezzo = (publicPrezzi.TotCostiBattCalc + publicPrezzi.ExtraVictaulicTot) / CoeffCor
       If publicPrezzi.ExtraPED > 0 Then
          If publicPrezzi.CoeffPED = 0 Then
             If RTrim(ARI.REGISTRATION.User) <> "CALVATRA" Then
@@ -1899,6 +1899,15 @@ Public Class PrezziBattCu
             ARI.Prezzo = 0
             ARI.CoilWeight = 0
          End If
+      End If
+
+      ' A price zeroed by a check above stays zero; on an error the weights are zeroed as well.
+      If ARI.Prezzo = 0 Then
+         If publicPrezzi.ErrPrezzo = "Si" Then
+            publicPrezzi.PesoEffBatt = 0
+            ARI.CoilWeight = 0
+         End If
+         Exit Sub
       End If
 
       If spess_lamiera_fla = 0 Or ARI.PA < 0.1 Then
