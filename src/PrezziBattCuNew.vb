@@ -499,6 +499,7 @@ Public Class PrezziBattCuNew
                 ARI.Prezzo = 0
                 CostoStagnAlette = 0
                 publicPrezzi.StagnAlette = 0
+            ElseIf ARI.FinCod.MATER = 3 Then
                 CostoStagnAlette = PesoAlette * publicPrezzi.StagnAlette
             Else
                 CostoStagnAlette = 0
@@ -803,7 +804,7 @@ Public Class PrezziBattCuNew
                 Densita = 0
             End If
 
-            If ARI.FinCod.MATER = 1 Or ARI.FinCod.MATER = 4 Then
+            If ARI.FinCod.MATER = 1 Or ARI.FinCod.MATER = 4 Or ARI.FinCod.MATER = 5 Then
                 ' One cross-member per full 1900 mm of length for aluminium-type fins, or per
                 ' 1500 mm for copper fins. Example: IA = 3800 gives 2; under 1900 gives none.
                 NumTraverse = Int(ARI.IA / 1900)
@@ -1597,17 +1598,24 @@ Public Class PrezziBattCuNew
                         CostoAlette = 0
                     End If
 
-                    If ARI.FinCod.MATER = 2 Or ARI.FinCod.MATER = 3 Then
-                        ' ARI.Prezzo is assigned unconditionally here, so any value it was
-                        ' given earlier in this block is replaced. Int(x) + 1 always rounds up
-                        ' by at least one unit: 123.0 becomes 124 and 123.4 becomes 124.
+                    If ARI.Prezzo = 0 Then
+                        ' A price zeroed earlier in this block stays zero; on an error the
+                        ' weights are zeroed as well.
+                        If publicPrezzi.ErrPrezzo = "Si" Then
+                            publicPrezzi.PesoEffBatt = 0
+                            ARI.CoilWeight = 0
+                        End If
+                    ElseIf ARI.FinCod.MATER = 2 Or ARI.FinCod.MATER = 3 Then
+                        ' Any nonzero value ARI.Prezzo was given earlier in this block is
+                        ' replaced here. Int(x) + 1 always rounds up by at least one unit:
+                        ' 123.0 becomes 124 and 123.4 becomes 124.
                         ARI.Prezzo = Int(PrezzoCu) + 1
                     Else
                         ARI.Prezzo = Int(PrezzoAl) + 1
                     End If
 
                     If ARI.Dati.ConstrOpt1 = "8" Or ARI.Dati.ConstrOpt1 = "9" Then
-                        If ARI.PA > 1 Then
+                        If ARI.PA > 1 And ARI.Prezzo <> 0 Then
                             If (ARI.FluidoInt = 1 Or ARI.FluidoInt = 5 Or ARI.FluidoInt = 7) And ARI.FinCod.MATER = 1 And (ARI.TubMat = 1 Or ARI.TubMat = 2) Then
                                 ' Dividing by 0.95 and rounding up again: 124 becomes 130.53,
                                 ' which rounds up to 131.
