@@ -170,6 +170,7 @@ Public Class ProtezioneSuperfic
             ' upper edge, e.g. 50 + 100 × 1.579 ≈ 207.92. The fin-spacing factor (PA) and the
             ' depth factor (z) then multiply it, and any out-of-range band sets 0. Example with x
             ' 115.2, PA 2.5, z 120: (207.92 + 15.2 × 1.798) × 1 × 1.04 ≈ 244.66.
+            ExtraProtection = 0
             If ARI.FinCod.MATER = 1 Then
                 'RAME
                 If x <= 100 Then
@@ -246,7 +247,7 @@ Public Class ProtezioneSuperfic
                 End If
             End If
             ' For non-negative x a valid price is at least 50 and every factor is at least 1. So 0
-            ' here only comes from an out-of-range band.
+            ' here only comes from an out-of-range band or a fin material with no price.
             If ExtraProtection = 0 Then
                 ErrPrezzo = "Si"
                 ARI.ErCode = "103"
@@ -275,6 +276,7 @@ Public Class ProtezioneSuperfic
             Else
                 x = 0
             End If
+            ExtraProtection = 0
             If ARI.FinCod.MATER = 1 Then
                 'RAME
                 If x <= 100 Then
