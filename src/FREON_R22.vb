@@ -139,7 +139,7 @@ Public Class FREON_R22
         'gj.1.1
         If ARI.HeatOrCool = 2 Then
             'Caso FreonCap
-            If ARI.TE < -20 Then
+            If ARI.TE < -20 Or CInt(ARI.TE) > 65 Or CInt(ARI.TU) < -20 Or CInt(ARI.TU) > 70 Then
                 ' On every error exit, GasInFract, InletSaturTemp and RefrigNam are left out
                 ' of this reset. ErCode is written only on failure, so after a successful call
                 ' it keeps whatever the caller left in it.
@@ -165,8 +165,8 @@ Public Class FREON_R22
                 Exit Sub
             End If
             ' CInt rounds to the nearest whole degree, with halves going to even: TE = 2.5 uses the 2 row
-            ' and 3.5 the 4 row. Only TE < -20 is rejected above. TE + 1, TE + 5 and TU must also land on
-            ' rows -20 to 70 for table data to be read.
+            ' and 3.5 the 4 row. TE off rows -20 to 65 and TU off rows -20 to 70 are rejected above, so
+            ' TE + 1, TE + 5 and TU all land on table rows.
             FreonDataMaa = rArray(CInt(ARI.TE) + 21)
             FreonDataUp = rArray(CInt(ARI.TE) + 22)
             ' Row TE + 5 is used only for the design pressure and as the start of the TempMax
@@ -288,7 +288,7 @@ Public Class FREON_R22
             End If
         Else
             'Caso FreonCda
-            If ARI.TU > 70 Then
+            If ARI.TU > 70 Or CInt(ARI.TE) < -19 Then
                 ' maggiore estremo superiore
                 ARI.ErCode = "048"
                 ARI.ErMesg = "REFRIGERANT DATA NOT FOUND"
@@ -311,8 +311,8 @@ Public Class FREON_R22
                 publicPrezzi.ExtraPED = 0
                 Exit Sub
             End If
-            ' Only TU > 70 is rejected in this branch. It reads rows TE and TE - 1, so TE must lie from
-            ' -19 to 70 to read table data. TU enters only through the superheat term below.
+            ' TU above 70 and TE below -19 are rejected above, since this branch reads rows TE and
+            ' TE - 1. TU enters only through the superheat term below.
             FreonDataMaa = rArray(CInt(ARI.TE) + 21)
             ' This is the previous degree, so mH2oPerGrado here is a backward difference: at TE = 40,
             ' (1.5336 - 1.4965) * 101.972 = 3.783.

@@ -159,8 +159,9 @@ Public Class FREON_R404A
         ARI.RefrigNam = "R404A"
         ' Cooling branch. It reads rows at TE, TE+1, TE+5 and TU.
         If ARI.HeatOrCool = 2 Then
-            ' There is no row below -20, so error 048 is returned with all results cleared.
-            If ARI.TE < -20 Then
+            ' Rows run from -20 to 70 for TE, TE+5 and TU, so error 048 is returned outside that
+            ' range with all results cleared.
+            If ARI.TE < -20 Or CInt(ARI.TE) > 65 Or CInt(ARI.TU) < -20 Or CInt(ARI.TU) > 70 Then
                 ARI.ErCode = "048"
                 ARI.ErMesg = "REFRIGERANT DATA NOT FOUND"
                 ARI.GasViscoPoise = 0
@@ -319,9 +320,9 @@ Public Class FREON_R404A
 
             Exit Sub
         Else ' unita caldo
-            ' Heating branch. Only TU is checked against 70 here, but all rows below are read at
-            ' TE and TE-1.
-            If ARI.TU > 70 Then
+            ' Heating branch. TU is checked against 70 and TE against the first row, since the
+            ' rows below are read at TE and TE-1.
+            If ARI.TU > 70 Or CInt(ARI.TE) < -19 Then
                 ARI.ErCode = "048"
                 ARI.ErMesg = "REFRIGERANT DATA NOT FOUND"
                 ARI.GasViscoPoise = 0

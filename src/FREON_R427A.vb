@@ -150,7 +150,7 @@ Public Class FREON_R427A
 
         ARI.RefrigNam = "R427A"
         If ARI.HeatOrCool = 2 Then
-            If ARI.TE < -20 Then
+            If ARI.TE < -20 Or CInt(ARI.TE) > 65 Or CInt(ARI.TU) < -20 Or CInt(ARI.TU) > 70 Then
                 ' Code 048 means the temperature is outside the table. Every output is zeroed, the
                 ' limits show ">>" and CatPed shows "??". ErCode is only set on failure, so a
                 ' successful call leaves any earlier code in place.
@@ -176,8 +176,8 @@ Public Class FREON_R427A
                 Exit Sub
             End If
             ' Rows are chosen by CInt, which rounds to the nearest whole degree (halves to even),
-            ' with no interpolation. Temp2 is one degree up and data five degrees up, so TE must
-            ' lie between -20 and 65 for all three rows to exist.
+            ' with no interpolation. Temp2 is one degree up and data five degrees up, so TE is
+            ' checked above to lie between -20 and 65 for all three rows to exist.
             Temp1 = Tabella(CInt(ARI.TE) + 21)
             Temp2 = Tabella(CInt(ARI.TE) + 1 + 21)
             data = Tabella(CInt(ARI.TE) + 5 + 21)
@@ -289,9 +289,9 @@ Public Class FREON_R427A
                 AriType.TsPrj = Temsat
             End If
         Else
-            ' This branch checks TU, but its rows come from TE and TE - 1, so TE must lie between
-            ' -19 and 70.
-            If ARI.TU > 70 Then
+            ' This branch checks TU, and TE against the first row, since its rows come from TE and
+            ' TE - 1.
+            If ARI.TU > 70 Or CInt(ARI.TE) < -19 Then
                 ARI.ErCode = "048"
                 ARI.ErMesg = "REFRIGERANT DATA NOT FOUND"
                 ARI.GasViscoPoise = 0
