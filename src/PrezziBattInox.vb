@@ -1724,8 +1724,14 @@ Public Class PrezziBattInox
                     End If
                 End If
                 ' Always rounds up to the next whole unit, even when the figure is already
-                ' whole: 1587.3 gives 1588 and 1500 gives 1501.
-                ARI.Prezzo = Int(ARI.Prezzo) + 1
+                ' whole: 1587.3 gives 1588 and 1500 gives 1501. A price zeroed by an error above
+                ' stays zero, and the weights are zeroed as well.
+                If publicPrezzi.ErrPrezzo = "Si" Then
+                    publicPrezzi.PesoEffBatt = 0
+                    ARI.CoilWeight = 0
+                Else
+                    ARI.Prezzo = Int(ARI.Prezzo) + 1
+                End If
                 If RTrim(ARI.REGISTRATION.User) = "3STC" Then
                 Else
                     ' More than one gas connection is priced only for the exempt user. Other
