@@ -46,6 +46,10 @@ Public Class RefrigerantCoilTests
         Assert.True(B.T2Reqrd > B.T1 And B.T2Reqrd < B.TE)
         Assert.Equal(1.0F, B.RC)
         Assert.InRange(AriType.PsPrj, 30.1, 30.3)                       ' (2.7261 MPa x 10 - 1) x 1.15
+        ' At 64 °C the design pressure, 46.97, is under the 47 limit but above the 70 °C row's
+        ' 46.6: the search for the design temperature ends on that last row.
+        B = Refrigerant(5, 64, 30, 1.0)
+        Assert.Equal("70", B.TempMax.Trim)
     End Sub
 
     <Fact>

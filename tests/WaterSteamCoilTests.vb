@@ -26,6 +26,11 @@ Public Class WaterSteamCoilTests
         Assert.InRange(AirSideKcalh(B), B.ReqPowerKcalh * 0.95, B.ReqPowerKcalh * 1.05)
         Assert.InRange(B.DPAmmH2O * 9.81, 30, 150)                   ' Pa
         Assert.InRange(B.DPWmH2O * 9.81, 5, 60)                      ' kPa, within DWIn 50 kPa + 20 %
+        ' Sizing for 60 kW, more than this air can give down to 7 °C water, runs out of rows.
+        Dim d = Coil.WaterCooling() : d.NRIn = 0 : d.PotRIn = 60
+        B = Coil.Fill(d)
+        Coil.Calculate(B)
+        Assert.Equal("051", B.ErCode)
     End Sub
 
     <Fact>
@@ -38,6 +43,11 @@ Public Class WaterSteamCoilTests
         Assert.Equal(1.0F, B.RC)                                     ' sensible only
         Assert.InRange(B.QW * 20, B.ReqPowerKcalh * 0.98, B.ReqPowerKcalh * 1.02)
         Assert.InRange(AirSideKcalh(B), B.ReqPowerKcalh * 0.95, B.ReqPowerKcalh * 1.05)
+        ' Sizing for 120 kW, air leaving within 0.3 K of the 80 °C water, needs more than 40 rows.
+        d.NRIn = 0 : d.PotRIn = 120
+        B = Coil.Fill(d)
+        Coil.Calculate(B)
+        Assert.Equal("051", B.ErCode)
     End Sub
 
     <Fact>
