@@ -14,9 +14,9 @@ Module FREON_R134a
         ' e genera i dati esistenti o pari a zero
         ' Questa è la versione definitiva ( 28/10/2015 )
 
-        Dim FinProf, CpGas, CpLiq As Single
+        Dim CondLiq, CpGas, CpLiq As Single
         Dim FreonDataMaa, FreonDataUp, FreonDataUM, FreonDataPs, FreonDataUMa As String
-        Dim EntLiq, EntGas, EntLiqU, TempEMin, FinPre, TempUMin, TempUMax, PressSat, PressSatUp, PresLoop As Single
+        Dim EntLiq, EntGas, EntLiqU, TempEMin, DensGas, DensLiq, TempUMax, PressSat, PressSatUp, PresLoop As Single
 
         ' There is one row per whole degree, from -20 (index 1) to 90 (index 111). The row for
         ' temperature T is rArray(T + 21); index 0 and 112 to 150 stay Nothing. Mid reads
@@ -141,7 +141,7 @@ Module FREON_R134a
         ' exits.
         ARI.RefrigNam = "R134a"
 
-        Dim PressLiq, PresDD, FinTemp As Single
+        Dim RowTemp, ViscGas, ViscLiq As Single
         Dim Pressione As String
         'gj.1.1
         If ARI.HeatOrCool = 2 Then
@@ -183,11 +183,11 @@ Module FREON_R134a
 
             TempEMin = ARI.TE
             TempUMax = ARI.TU
-            PresDD = Val(Mid(FreonDataMaa, 131, 6)) ' Viscosità gas poise
-            FinTemp = Val(Mid(FreonDataMaa, 121, 6)) ' Viscosità liq poise
-            FinPre = Val(Mid(FreonDataMaa, 31, 7)) ' Gas Density kg/m3
-            TempUMin = Val(Mid(FreonDataMaa, 21, 6)) ' Liq Density kg/m3
-            FinProf = Val(Mid(FreonDataMaa, 101, 6)) ' Conduc. W/mgrd
+            ViscGas = Val(Mid(FreonDataMaa, 131, 6)) ' Viscosità gas poise
+            ViscLiq = Val(Mid(FreonDataMaa, 121, 6)) ' Viscosità liq poise
+            DensGas = Val(Mid(FreonDataMaa, 31, 7)) ' Gas Density kg/m3
+            DensLiq = Val(Mid(FreonDataMaa, 21, 6)) ' Liq Density kg/m3
+            CondLiq = Val(Mid(FreonDataMaa, 101, 6)) ' Conduc. W/mgrd
             CpGas = Val(Mid(FreonDataMaa, 91, 6))
             CpLiq = Val(Mid(FreonDataMaa, 81, 6))
             EntLiq = Val(Mid(FreonDataMaa, 41, 6))
@@ -195,15 +195,15 @@ Module FREON_R134a
             EntLiqU = Val(Mid(FreonDataUMa, 41, 6))
             PressSat = Val(Mid(FreonDataMaa, 11, 6))
             PressSatUp = Val(Mid(FreonDataUp, 11, 6))
-            ARI.GasViscoPoise = PresDD / 100000
-            ARI.ViscoPoise = FinTemp / 100000
-            ARI.GasDensity = FinPre / 1000
-            ARI.LiqDensity = TempUMin / 1000
+            ARI.GasViscoPoise = ViscGas / 100000
+            ARI.ViscoPoise = ViscLiq / 100000
+            ARI.GasDensity = DensGas / 1000
+            ARI.LiqDensity = DensLiq / 1000
             ARI.LiqHeatCapac = CpLiq / 4.1868 ' Cp liquido kcal
             ARI.CpRefGas = CpGas / 4.1868 ' Cp gas kcal
             ' Worked example at TE = -20: 101.07 / 1000 * 0.86 = 0.0869. The slope below uses
             ' the TE + 1 row; at TE = 0 it gives (0.3035 - 0.2928) * 101.972 = 1.091.
-            ARI.LiqConduct = FinProf / 1000 * 0.86 ' Q9
+            ARI.LiqConduct = CondLiq / 1000 * 0.86 ' Q9
             ' mmH2o da saturaz temp erogaz 
             ARI.mH2oPerGrado = (PressSatUp - PressSat) * 101.972 / 1
             ' calore latente a saturazione
@@ -269,7 +269,7 @@ Module FREON_R134a
                 publicPrezzi.ExtraPED = 0
                 Exit Sub
             End If
-            PressLiq = Val(Mid(FreonDataUM, 1, 6))
+            RowTemp = Val(Mid(FreonDataUM, 1, 6))
             ' Below 10 the design values are fixed at 10 and 42. The search below would also
             ' give 42 for 10: row 43 yields 1.1009 * 10 - 1 = 10.009, which is >= 10, while
             ' row 42 yields 9.722.
@@ -284,19 +284,19 @@ Module FREON_R134a
                 ' row reaches PreMax or when it steps past the 90 row; rows past 90 are
                 ' Nothing.
                 Do
-                    PressLiq = PressLiq + 1
-                    FreonDataPs = rArray(PressLiq + 21)
+                    RowTemp = RowTemp + 1
+                    FreonDataPs = rArray(RowTemp + 21)
                     PresLoop = Val(Mid(FreonDataPs, 11, 6)) * 10 - 1
-                    If PresLoop >= Val(ARI.PreMax) Or PressLiq > 90 Then Exit Do
+                    If PresLoop >= Val(ARI.PreMax) Or RowTemp > 90 Then Exit Do
                 Loop
                 ' The loop stops on the first row at or above PreMax; stepping back one leaves
                 ' the highest whole degree still below it. With PreMax 10.54 and a start at
                 ' 40, it tests 41 to 45, exits at 45 (10.599) and keeps 44.
-                PressLiq = PressLiq - 1
+                RowTemp = RowTemp - 1
                 ' From here on, Pressione holds a temperature.
-                Pressione = PressLiq
+                Pressione = RowTemp
                 ARI.TempMax = VirgP(Pressione)
-                TsPrj = PressLiq
+                TsPrj = RowTemp
             End If
         Else
             'Caso FreonCda
@@ -330,24 +330,24 @@ Module FREON_R134a
             ' TE = 40, (1.0166 - 0.9896) * 101.972 = 2.753.
             FreonDataUp = rArray(CInt(ARI.TE) - 1 + 21)
             TempEMin = ARI.TE
-            PresDD = Val(Mid(FreonDataMaa, 131, 6)) ' Viscosità gas poise
-            FinTemp = Val(Mid(FreonDataMaa, 121, 6)) ' Viscosità liq poise
-            FinPre = Val(Mid(FreonDataMaa, 31, 7)) ' Gas Density kg/m3
-            TempUMin = Val(Mid(FreonDataMaa, 21, 6)) ' Liq Density kg/m3
-            FinProf = Val(Mid(FreonDataMaa, 101, 6)) ' Conduc. W/mgrd
+            ViscGas = Val(Mid(FreonDataMaa, 131, 6)) ' Viscosità gas poise
+            ViscLiq = Val(Mid(FreonDataMaa, 121, 6)) ' Viscosità liq poise
+            DensGas = Val(Mid(FreonDataMaa, 31, 7)) ' Gas Density kg/m3
+            DensLiq = Val(Mid(FreonDataMaa, 21, 6)) ' Liq Density kg/m3
+            CondLiq = Val(Mid(FreonDataMaa, 101, 6)) ' Conduc. W/mgrd
             CpGas = Val(Mid(FreonDataMaa, 91, 6))
             CpLiq = Val(Mid(FreonDataMaa, 81, 6))
             EntLiq = Val(Mid(FreonDataMaa, 41, 6))
             EntGas = Val(Mid(FreonDataMaa, 51, 6))
             PressSat = Val(Mid(FreonDataMaa, 11, 6))
             PressSatUp = Val(Mid(FreonDataUp, 11, 6))
-            ARI.GasViscoPoise = PresDD / 100000
-            ARI.ViscoPoise = FinTemp / 100000
-            ARI.GasDensity = FinPre / 1000
-            ARI.LiqDensity = TempUMin / 1000
+            ARI.GasViscoPoise = ViscGas / 100000
+            ARI.ViscoPoise = ViscLiq / 100000
+            ARI.GasDensity = DensGas / 1000
+            ARI.LiqDensity = DensLiq / 1000
             ARI.LiqHeatCapac = CpLiq / 4.1868 ' Cp liquido kcal
             ARI.CpRefGas = CpGas / 4.1868 ' Cp gas kcal
-            ARI.LiqConduct = FinProf / 1000 * 0.86 ' Q9
+            ARI.LiqConduct = CondLiq / 1000 * 0.86 ' Q9
             ' mmH2o da saturaz temp erogaz 
             ARI.mH2oPerGrado = (PressSat - PressSatUp) * 101.972 / 1
             ' calore latente a saturazione
@@ -388,7 +388,7 @@ Module FREON_R134a
                 Exit Sub
             End If
             ' The search starts from the TE row, the same row the design pressure came from.
-            PressLiq = Val(Mid(FreonDataMaa, 1, 6))
+            RowTemp = Val(Mid(FreonDataMaa, 1, 6))
             If Val(ARI.PreMax) < 10 Then
                 ARI.PreMax = "10"
                 ARI.TempMax = "42"  'gj.4.2
@@ -396,15 +396,15 @@ Module FREON_R134a
                 TsPrj = 42
             Else
                 Do
-                    PressLiq = PressLiq + 1
-                    FreonDataPs = rArray(PressLiq + 21)
+                    RowTemp = RowTemp + 1
+                    FreonDataPs = rArray(RowTemp + 21)
                     PresLoop = Val(Mid(FreonDataPs, 11, 6)) * 10 - 1
-                    If PresLoop >= Val(ARI.PreMax) Or PressLiq > 90 Then Exit Do
+                    If PresLoop >= Val(ARI.PreMax) Or RowTemp > 90 Then Exit Do
                 Loop
-                PressLiq = PressLiq - 1
-                Pressione = PressLiq
+                RowTemp = RowTemp - 1
+                Pressione = RowTemp
                 ARI.TempMax = VirgP(Pressione)
-                TsPrj = PressLiq
+                TsPrj = RowTemp
             End If
         End If
 
