@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Air-properties job (AirUt2 in atm and kcal/kg, AirUtl in hPa and kcal/kg) against the ASHRAE
+''' Air properties (AirUt2 in atm and kcal/kg, AirUtl in hPa and kcal/kg) against the ASHRAE
 ''' Handbook Fundamentals (2017) psychrometric values at sea level.
 ''' </summary>
 Public Class AirPropertiesTests

@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Calculation modes (job 6): standard, tested with the SCARTO tolerance and EUROVENT, for a water
+''' Calculation modes: standard, tested with the SCARTO tolerance and EUROVENT, for a water
 ''' and a refrigerant coil of geometry 1; the labels TreSTc reports for them; overall against
 ''' finned dimensions; the water coil on geometries 2-4.
 ''' </summary>

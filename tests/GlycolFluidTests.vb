@@ -1,8 +1,8 @@
 Imports Xunit
 
 ''' <summary>
-''' Glycol coils (jobs 2 and 5) through the stages behind the licence check, and the fluid tables
-''' of fluids.dat read by Calc3 (job 11). Reference figures: Melinder (IIR 2010) for the aqueous
+''' Glycol coils through the stages behind the licence check, and the fluid tables
+''' of fluids.dat read by Calc3. Reference figures: Melinder (IIR 2010) for the aqueous
 ''' glycols, Lemmon et al. (2000, 2004) for air at 1 atm.
 ''' </summary>
 Public Class GlycolFluidTests

@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Helpers a caller may use (job 11): fin and tube thickness lists of FinsC and the unit
+''' Helpers a caller may use: fin and tube thickness lists of FinsC and the unit
 ''' conversion of the input record, AirUt3.UnitConver.
 ''' </summary>
 Public Class HelperCallsTests

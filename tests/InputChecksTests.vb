@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Input checks of TreSTc (job 7) and the licence check (job 10): without the registration file
+''' Input checks of TreSTc and the licence check: without the registration file
 ''' every call returns ERCode 163, whatever the input, and never throws.
 ''' </summary>
 Public Class InputChecksTests

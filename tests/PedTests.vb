@@ -1,8 +1,8 @@
 Imports Xunit
 
 ''' <summary>
-''' PED category of the headers (job 8) after a calculation, as TreSTc runs and reports it, and
-''' the design-pressure helpers PED.PressioneFreonVapore and PED.CalcPressFreon (job 11).
+''' PED category of the headers after a calculation, as TreSTc runs and reports it, and
+''' the design-pressure helpers PED.PressioneFreonVapore and PED.CalcPressFreon.
 ''' </summary>
 Public Class PedTests
 

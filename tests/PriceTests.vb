@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Price job (9): the demo registration's price table DLL_DEMO.TAB read by publicPrezzi.LetturaCod,
+''' Prices: the demo registration's price table DLL_DEMO.TAB read by publicPrezzi.LetturaCod,
 ''' the copper, new copper and steel/stainless price routines and surface protection. The
 ''' registration normally comes from the licence file, so each test sets it on its own record.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Refrigerant coils (job 4) through the calculation stages behind the licence check: the R410A
+''' Refrigerant coils through the calculation stages behind the licence check: the R410A
 ''' evaporator with its capillaries and the R410A condenser, the coils of the four refrigerants
 ''' whose tables were added (R22, R404A, R407F, R427A), and the branches their classes share.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Water (job 1) and steam (job 3) coils through the calculation stages behind the licence
+''' Water and steam coils through the calculation stages behind the licence
 ''' check, and the fin-geometry lookup in wgeom.dat (Calc4.DATIFIX) that every calculation makes.
 ''' </summary>
 Public Class WaterSteamCoilTests
