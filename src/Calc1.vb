@@ -140,6 +140,7 @@ Shared Sub CalcValsFromRC(ByRef ARI As AriType.Aridata)
 End Sub
 Shared Sub CalcWithOverallDim(ByRef ARI As AriType.Aridata)
     Dim AripNEW As Integer
+    Dim Pitch As Single = Val(Mid(Trim(ARI.PASSO), 2, 2))
     Calc5.DimensCalc(ARI)
     If ARI.FluidoInt = 3 And ARI.PosizVap = 3 Then
         If ARI.CoilFTB = 0 Then
@@ -168,9 +169,9 @@ Shared Sub CalcWithOverallDim(ByRef ARI As AriType.Aridata)
                     ARI.NT = ARI.NT * 2
                 End If
             Else
-                ARI.EffectiveFaceHi = ARI.EffectiveFaceHi - Val(Mid(Trim(ARI.PASSO), 2, 2))
+                ARI.EffectiveFaceHi = ARI.EffectiveFaceHi - Pitch
                 ARI.QuotB = ARI.EffectiveFaceHi
-                ARI.NT = ARI.EffectiveFaceHi / Val(Mid(Trim(ARI.PASSO), 2, 2))
+                ARI.NT = ARI.EffectiveFaceHi / Pitch
             End If
         ElseIf ARI.CoilFTB < ARI.OverallB Then
             If ARI.Geometria = 10 Then
@@ -189,10 +190,10 @@ Shared Sub CalcWithOverallDim(ByRef ARI As AriType.Aridata)
                     End If
                 End If
             Else
-                If ARI.OverallB - ARI.CoilFTB >= Val(Mid(Trim(ARI.PASSO), 2, 2)) Then
-                    ARI.EffectiveFaceHi = ARI.EffectiveFaceHi + Val(Mid(Trim(ARI.PASSO), 2, 2))
+                If ARI.OverallB - ARI.CoilFTB >= Pitch Then
+                    ARI.EffectiveFaceHi = ARI.EffectiveFaceHi + Pitch
                     ARI.QuotB = ARI.EffectiveFaceHi
-                    ARI.NT = ARI.EffectiveFaceHi / Val(Mid(Trim(ARI.PASSO), 2, 2))
+                    ARI.NT = ARI.EffectiveFaceHi / Pitch
                 End If
             End If
         End If
