@@ -250,7 +250,7 @@ Public Class FREON_R407C
                     Temsat = Temsat + 1
                     Temp2 = Tabella(CInt(Temsat + 21))
                     ttp = Val(Mid(Temp2, 16, 6)) * 10 - 1
-                Loop Until ttp >= Val(ARI.PreMax) OrElse Temsat + 21 > 91
+                Loop Until ttp >= Val(ARI.PreMax) OrElse Temsat > 70
                 Temsat = Temsat - 1
                 Stringa = CStr(Temsat)
                 ARI.TempMax = CStr(AirUt2.VirgP(Stringa))
@@ -357,7 +357,7 @@ Public Class FREON_R407C
                     Temsat = Temsat + 1
                     Temp2 = Tabella(CInt(Temsat + 21))
                     ttp = Val(Mid(Temp2, 16, 6)) * 10 - 1
-                Loop Until ttp >= Val(ARI.PreMax) OrElse Temsat + 21 > 91
+                Loop Until ttp >= Val(ARI.PreMax) OrElse Temsat > 70
                 Temsat = Temsat - 1
                 data = CStr(Temsat)
                 ARI.TempMax = CStr(AirUt2.VirgP(data))
