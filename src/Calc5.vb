@@ -1276,7 +1276,7 @@ L1051:
                         If ARI.NC <= fng(Z4, "  1  3  6 13 22 38 54 90140", 3) Then Exit For
                     End If
                 End If
-                If Z4 > 9 Then
+                If Z4 = 9 Then
                     If (ARI.ErCode.Trim() = "" And ARI.ErMesg.Trim() = "") Then
                         ARI.ErCode = "072"
 
@@ -1715,7 +1715,7 @@ L1051:
             Else
                 If ARI.NC <= fng(Z4, "  1  3  6 13 22 38 54 90140", 3) Then Exit For
             End If
-            If (Z4 > 9) Then
+            If (Z4 = 9) Then
                 If (ARI.ErCode.Trim() = "" And ARI.ErMesg.Trim() = "") Then
                     ARI.ErCode = "072"
 

@@ -31,6 +31,11 @@ Public Class WaterSteamCoilTests
         B = Coil.Fill(d)
         Coil.Calculate(B)
         Assert.Equal("051", B.ErCode)
+        ' 150 circuits on 8 rows of 40 tubes: more than the largest header (140 circuits) takes.
+        d = Coil.WaterCooling() : d.HBIn = 2400 : d.NRIn = 8 : d.NCIn = 150 : d.AQIn = 2
+        B = Coil.Fill(d)
+        Coil.Calculate(B)
+        Assert.Equal("072", B.ErCode)
     End Sub
 
     <Fact>
