@@ -1541,7 +1541,7 @@ Partial Public Class MainClass3S
                             If B Then
                                 sT = 0.35
                             Else
-                                b2 = xT > 27 And xT <= 61
+                                b2 = xT > 26 And xT <= 61
                                 If b2 Then
                                     sT = 0.5
                                 Else
@@ -1559,7 +1559,7 @@ Partial Public Class MainClass3S
                             If ii Then
                                 sT = 0.4
                             Else
-                                b2 = xT > 47 And xT <= 61
+                                b2 = xT > 46 And xT <= 61
                                 If b2 Then
                                     sT = 0.5
                                 Else
@@ -1578,7 +1578,7 @@ Partial Public Class MainClass3S
                                 If B Then
                                     sT = 0.35
                                 Else
-                                    b2 = xT > 47 And xT <= 64
+                                    b2 = xT > 33 And xT <= 64
                                     If b2 Then
                                         sT = 0.5
                                     Else
@@ -1628,7 +1628,7 @@ Partial Public Class MainClass3S
                                     If ii Then
                                         sT = 0.4
                                     Else
-                                        b2 = xT > 47 And xT <= 62
+                                        b2 = xT > 46 And xT <= 62
                                         If b2 Then
                                             sT = 0.5
                                         Else

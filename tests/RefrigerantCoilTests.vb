@@ -53,6 +53,19 @@ Public Class RefrigerantCoilTests
     End Sub
 
     <Fact>
+    Public Sub TubeThicknessBandsMeet()
+        ' 0.5 mm copper tubes at temperatures that fell between two bands of minimum thickness:
+        ' R407C on P30-12 at 40 °C, R22 and R407C on geometry 1 at 47 °C, R404A on P30-12 at 27 °C.
+        For Each c In {(3, 40, 4), (1, 47, 1), (3, 47, 1), (4, 27, 4)}
+            Dim d = Coil.WaterCooling() : d.FunctionType = 4 : d.FluidNumber = c.Item1 : d.TEIn = c.Item2 : d.T1 = 20 : d.DWIn = 0
+            d.FixedCoilGeom = c.Item3 : d.TubeThick = 0.5
+            Dim B = Coil.Fill(d)
+            Coil.Calculate(B)
+            Assert.Equal("", B.ErCode.Trim)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub EvaporatorThatTakesTheSecondCapacityPass()
         ' R22 at 3 °C with 4 rows needs more rows than it has (NrReq above NR x 1.005), so
         ' CicloFinSpac calculates it again on its circuits and goes on to the circuit check and
