@@ -592,6 +592,7 @@ Public Class PED
             ExtraPED = 0
             ARI.Prezzo = 0
             '29/11/2013
+            ARI.ErCode = "029"
             ARI.ErMesg = "Heat exchanger subject to PED testing, in conformity to PED 2014/68/UE directive - Please contact the technical department to check the category and calculate price"
             Exit Sub
         End If

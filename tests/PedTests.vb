@@ -59,6 +59,11 @@ Public Class PedTests
         Assert.Equal("Cat. 1", B.CatPed)
         Assert.Equal("029", B.ErCode)
         Assert.Equal(0.0F, B.Prezzo)
+        ' Water at 150/130 °C heating dry air from 112 °C, above 110 °C on both sides: notice 029.
+        Dim hot = Coil.WaterCooling() : hot.T1 = 112 : hot.UR1 = 1 : hot.TEIn = 150 : hot.TUIn = 130 : hot.NRIn = 2
+        B = Checked(hot)
+        Assert.Equal("??", B.CatPed)
+        Assert.Equal("029", B.ErCode)
     End Sub
 
     <Fact>
