@@ -1206,7 +1206,7 @@ L1051:
             End If
         End If
 
-        If Not (CodErr = "" Or ARI.ErCode = "") Then
+        If (CodErr <> "") Then
             Call NonCalcolato(ARI)
         End If
 

@@ -68,6 +68,12 @@ Public Class WaterSteamCoilTests
         ' Condensing steam: about 2100 kJ/kg (500 kcal/kg) per kg/h of condensate.
         Assert.InRange(B.ReqPowerKcalh / B.QW, 450, 560)
         Assert.InRange(AirSideKcalh(B), B.ReqPowerKcalh * 0.95, B.ReqPowerKcalh * 1.05)
+        ' Vertical, four rows: steam headers are sized for three rows at most, so no dimension is given.
+        d.PosizVap = 1 : d.NRIn = 4 : d.NCIn = 14
+        B = Coil.Fill(d)
+        Coil.Calculate(B)
+        Assert.Equal("", B.InletConnection.Trim)
+        Assert.Equal(0.0F, B.Volint)
     End Sub
 
     <Fact>
